@@ -27,7 +27,7 @@ Public Class Form1
     Dim mods1Path As String = appdata & "\.minecraft\mods\"
     Dim minecraft1Path As String = appdata & "\.minecraft\"
     Dim configPath As String = appdata & "\.minecraft\config\"
-    Dim minecraftBackup As String = "C:\Minecraft_Backup"
+    Dim minecraftBackup As String = Path.GetPathRoot(appdata) & "Minecraft_Backup"
     Dim threadwork As Boolean
     Dim tempp As String()
     Dim version_info As String
@@ -136,8 +136,8 @@ Public Class Form1
     Public Sub backup()
         SyncLock "runner"
             MsgBox("Depending on how many world saves you have and how big they are the backup might take a while. Please be Patient!")
-            If Not System.IO.Directory.Exists("C:\Minecraft_Backup\") Then
-                System.IO.Directory.CreateDirectory("C:\Minecraft_Backup\")
+            If Not System.IO.Directory.Exists(minecraftBackup & "\") Then
+                System.IO.Directory.CreateDirectory(minecraftBackup & "\")
             End If
             Me.Invoke(Sub() Label2.Text = "packing backup files")
             Dim today As String = Format(Now(), "dd-MM-yyyy")
@@ -149,11 +149,11 @@ Public Class Form1
                 'delete command 
                 Kill(appdata & "\.minecraft\screenshots\*.tga")
             End If
-            Dim zippath As String = "C:\Minecraft_Backup\" & backupdate & " (" & backuptitle & ")" & ".zip"
+            Dim zippath As String = minecraftBackup & "\" & backupdate & " (" & backuptitle & ")" & ".zip"
             Me.Invoke(Sub() Label2.Text = "compressing backup files")
             Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip()
             fz.CreateZip(zippath, minecraft1Path, True, "")
-            MsgBox("A backup of your Minecraft has been created." & vbCrLf & vbCrLf & "It can be found by going to C:\Minecraft_Backup")
+            MsgBox("A backup of your Minecraft has been created." & vbCrLf & vbCrLf & "It can be found by going to " & minecraftBackup)
             Me.Invoke(Sub() Me.callInstaller())
         End SyncLock
     End Sub
@@ -434,8 +434,8 @@ Public Class Form1
     End Sub
 
     Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.Click
-        If My.Computer.FileSystem.DirectoryExists("C:\Minecraft_Backup") = True Then
-            Process.Start("C:\Minecraft_Backup")
+        If My.Computer.FileSystem.DirectoryExists(minecraftBackup) = True Then
+            Process.Start(minecraftBackup)
         End If
     End Sub
 
@@ -476,7 +476,7 @@ Public Class Form1
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim druknfile As New OpenFileDialog
-        druknfile.InitialDirectory = "C:\Minecraft_Backup\"
+        druknfile.InitialDirectory = minecraftBackup & "\"
         druknfile.Filter = "Zip Files|*.zip"
         druknfile.FilterIndex = 1
         druknfile.RestoreDirectory = True
@@ -506,6 +506,7 @@ Public Class Form1
                 End If
                 Button1.Enabled = True
 
+                My.Computer.FileSystem.CreateDirectory(appdata & "\brivanor\mod_temp\")
                 If My.Computer.FileSystem.FileExists(modtemp & ".txt") = False Then
                     My.Computer.FileSystem.WriteAllText(modtemp & ".txt", modVersion_new, False)
                 ElseIf My.Computer.FileSystem.FileExists(modtemp & ".txt") Then
