@@ -221,14 +221,19 @@ Module Tests
         Next
     End Sub
 
+    ' Starts the installer and installs the mod, No to the backup question.
+    Sub InstallWithoutBackup(box As Sandbox, Optional folder As String = Nothing)
+        box.Launch(folder)
+        WaitReady(box)
+        Click("Install Mod")
+        Answer("No")
+        WaitFor("installed", 60)
+        Answer("OK")
+    End Sub
+
     Sub InstallModWithoutBackup()
         Using box As New Sandbox()
-            box.Launch()
-            WaitReady(box)
-            Click("Install Mod")
-            Answer("No")
-            WaitFor("installed", 60)
-            Answer("OK")
+            InstallWithoutBackup(box)
             CheckInstalled(box)
         End Using
     End Sub
@@ -280,23 +285,23 @@ Module Tests
             Dim folder = Path.Combine(box.Dir, "installer")
             My.Computer.FileSystem.CopyDirectory(Build, folder)
             File.Delete(Path.Combine(folder, "ICSharpCode.SharpZipLib.dll"))
-            box.Launch(folder)
-            WaitReady(box)
-            Click("Install Mod")
-            Answer("No")
-            WaitFor("installed", 60)
-            Answer("OK")
+            InstallWithoutBackup(box, folder)
             Check(File.ReadAllBytes(Path.Combine(folder, "ICSharpCode.SharpZipLib.dll")).SequenceEqual(File.ReadAllBytes(Path.Combine(Build, "ICSharpCode.SharpZipLib.dll"))), "library not written out")
             CheckInstalled(box)
         End Using
     End Sub
 
+    ' A backup zip that holds one world, saves/World2.
+    Function MakeBackup(box As Sandbox) As String
+        Directory.CreateDirectory(Path.Combine(box.Dir, "saved/saves/World2"))
+        File.WriteAllText(Path.Combine(box.Dir, "saved/saves/World2/level.dat"), "restored world")
+        Call New FastZip().CreateZip(Path.Combine(box.Dir, "backup.zip"), Path.Combine(box.Dir, "saved"), True, "")
+        Return Path.Combine(box.Dir, "backup.zip")
+    End Function
+
     Sub RestoreUnpacksTypedBackup()
         Using box As New Sandbox()
-            Dim backup = Path.Combine(box.Dir, "backup.zip")
-            Directory.CreateDirectory(Path.Combine(box.Dir, "saved/saves/World2"))
-            File.WriteAllText(Path.Combine(box.Dir, "saved/saves/World2/level.dat"), "restored world")
-            Call New FastZip().CreateZip(backup, Path.Combine(box.Dir, "saved"), True, "")
+            Dim backup = MakeBackup(box)
             box.Launch()
             WaitReady(box)
             ClickAt(Tab("Restore"))
@@ -316,9 +321,7 @@ Module Tests
 
     Sub SelectBackupPutsChosenZipInBox()
         Using box As New Sandbox()
-            Dim backup = Path.Combine(box.Dir, "chosen.zip")
-            Directory.CreateDirectory(Path.Combine(box.Dir, "empty"))
-            Call New FastZip().CreateZip(backup, Path.Combine(box.Dir, "empty"), True, "")
+            Dim backup = MakeBackup(box)
             box.Launch()
             WaitReady(box)
             ClickAt(Tab("Restore"))
@@ -327,11 +330,11 @@ Module Tests
             Run("xdotool", "type --delay 20 """ & backup & """")
             Run("xdotool", "key Return")
             Check(WaitUntil(Function() Not Visible("Open"), 5), "file dialog stayed open")
-            ' Restore now finds the chosen zip in the box: it unpacks it (an empty zip) and says so.
+            ' Restore now finds the chosen zip in the box.
             ClickAt(RestoreButton)
             Answer("Yes")
             Answer("OK")
-            Check(Directory.GetFileSystemEntries(Path.Combine(box.Minecraft, "mods")).Length = 0, "chosen zip not in the box")
+            Check(File.Exists(Path.Combine(box.Minecraft, "saves/World2/level.dat")), "chosen zip not in the box")
         End Using
     End Sub
 
