@@ -263,6 +263,7 @@ Module Tests
             Next
         End Try
     End Sub
+
     Sub InstallModSiteWithoutModShowsErrorAndDropsDownloads()
         Using box As New Sandbox()
             File.Delete(Path.Combine(box.Site, "mods/1.3.2/MorePlayerModels1.3.2.zip"))
@@ -367,7 +368,6 @@ Module Tests
             WaitFor(MainWindow)
             ClickAt(Tab("Options"))
             WaitFor("More Player Models 1.2 for Minecraft 1.3.2")
-            ClickAt(Tab("Options"))
             Click("Reset Installer")
             Answer("OK")
             Check(first.WaitForExit(10000), "installer did not restart")
