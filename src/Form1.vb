@@ -64,6 +64,7 @@ Public Class Form1
         If My.Computer.FileSystem.FileExists(jarPath) = False Then
             MsgBox("Minecraft.jar file could not be found! Please run minecraft, log in and then use the installer.")
             Me.Close()
+            Exit Sub
         End If
         If Not BackgroundWorker1.IsBusy = True Then
             ' Start the asynchronous operation.
@@ -135,26 +136,32 @@ Public Class Form1
 
     Public Sub backup()
         SyncLock "runner"
-            MsgBox("Depending on how many world saves you have and how big they are the backup might take a while. Please be Patient!")
-            If Not System.IO.Directory.Exists(minecraftBackup & "\") Then
-                System.IO.Directory.CreateDirectory(minecraftBackup & "\")
-            End If
-            Me.Invoke(Sub() Label2.Text = "packing backup files")
-            Dim today As String = Format(Now(), "dd-MM-yyyy")
-            Dim hour As String = Format(Now(), "Hmm")
-            Dim backupdate As String = today + "@" + hour
-            Dim backuptitle As String = backupname
-            Me.Invoke(Sub() Label2.Text = "removing tga files")
-            If My.Computer.FileSystem.FileExists(appdata & "\.minecraft\screenshots\*.tga") = True Then
-                'delete command 
-                Kill(appdata & "\.minecraft\screenshots\*.tga")
-            End If
-            Dim zippath As String = minecraftBackup & "\" & backupdate & " (" & backuptitle & ")" & ".zip"
-            Me.Invoke(Sub() Label2.Text = "compressing backup files")
-            Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip()
-            fz.CreateZip(zippath, minecraft1Path, True, "")
-            MsgBox("A backup of your Minecraft has been created." & vbCrLf & vbCrLf & "It can be found by going to " & minecraftBackup)
-            Me.Invoke(Sub() Me.callInstaller())
+            Try
+                MsgBox("Depending on how many world saves you have and how big they are the backup might take a while. Please be Patient!")
+                If Not System.IO.Directory.Exists(minecraftBackup & "\") Then
+                    System.IO.Directory.CreateDirectory(minecraftBackup & "\")
+                End If
+                Me.Invoke(Sub() Label2.Text = "packing backup files")
+                Dim today As String = Format(Now(), "dd-MM-yyyy")
+                Dim hour As String = Format(Now(), "Hmm")
+                Dim backupdate As String = today + "@" + hour
+                Dim backuptitle As String = backupname
+                Me.Invoke(Sub() Label2.Text = "removing tga files")
+                If Dir(appdata & "\.minecraft\screenshots\*.tga") <> "" Then
+                    'delete command 
+                    Kill(appdata & "\.minecraft\screenshots\*.tga")
+                End If
+                Dim zippath As String = minecraftBackup & "\" & backupdate & " (" & backuptitle & ")" & ".zip"
+                Me.Invoke(Sub() Label2.Text = "compressing backup files")
+                Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip()
+                fz.CreateZip(zippath, minecraft1Path, True, "")
+                MsgBox("A backup of your Minecraft has been created." & vbCrLf & vbCrLf & "It can be found by going to " & minecraftBackup)
+                Me.Invoke(Sub() Me.callInstaller())
+            Catch ex As Exception
+                threadwork = False
+                Me.Invoke(Sub() Label2.Visible = False)
+                MsgBox(ex.Message)
+            End Try
         End SyncLock
     End Sub
 
@@ -177,7 +184,7 @@ Public Class Form1
                     _Downloader = New WebFileDownloader
                     _Downloader.DownloadFileWithProgress("http://www.modfiles.example/requisites/vital/aux3.class", auxpath)
                 End If
-                If forgetouse <> Nothing Then
+                If forgeversion <> Nothing Then
                     If My.Computer.FileSystem.DirectoryExists(forgetouse) = False Then
                         My.Computer.FileSystem.CreateDirectory((forgetouse))
                     End If
@@ -199,6 +206,11 @@ Public Class Form1
                     Dim fz2 As New ICSharpCode.SharpZipLib.Zip.FastZip()
                     fz2.ExtractZip(jarPath, savePath, "")
                 Else
+                    Me.Invoke(Sub()
+                                  ProgressBar1.Visible = False
+                                  Label2.Visible = False
+                                  threadwork = False
+                              End Sub)
                     Exit Sub
                 End If
 
@@ -397,7 +409,7 @@ Public Class Form1
             Dim msg As MsgBoxResult = MsgBox("Are you sure you wish to restore to earlier backup?", MsgBoxStyle.YesNo)
             If msg = MsgBoxResult.Yes Then
 
-                If TextBox1.Text = "" Then
+                If TextBox1.Text = "" OrElse My.Computer.FileSystem.FileExists(TextBox1.Text) = False Then
                     MsgBox("Please select a backup before trying to restore.")
                     Exit Sub
                 Else
@@ -447,9 +459,10 @@ Public Class Form1
             BackgroundWorker1.ReportProgress(100, versfil)
             BackgroundWorker1.CancelAsync()
         Catch ex As Exception
-            Timer1.Enabled = False
-
-            Label4.Text = modIs & " " & mineccraftversion
+            Me.Invoke(Sub()
+                          Timer1.Enabled = False
+                          Label4.Text = modIs & " " & mineccraftversion
+                      End Sub)
             If My.Computer.FileSystem.FileExists(modtemp) Then
                 Dim infoReader As System.IO.FileInfo
                 infoReader = My.Computer.FileSystem.GetFileInfo(modtemp)
@@ -622,32 +635,34 @@ Public Class Form1
     End Sub
 
     Private Sub AuxFixDelete()
+        Dim zip As ICSharpCode.SharpZipLib.Zip.ZipFile = Nothing
         Try
-            Dim zip As ICSharpCode.SharpZipLib.Zip.ZipFile
             zip = New ICSharpCode.SharpZipLib.Zip.ZipFile(jarPath)
             zip.BeginUpdate()
             zip.Delete("aux.class")
             zip.CommitUpdate()
-            zip.Close()
         Catch ex As Exception
+        Finally
+            If zip IsNot Nothing Then zip.Close()
         End Try
     End Sub
 
     Private Sub AuxFixAdd()
+        Dim zip As ICSharpCode.SharpZipLib.Zip.ZipFile = Nothing
         Try
-            Dim zip As ICSharpCode.SharpZipLib.Zip.ZipFile
             zip = New ICSharpCode.SharpZipLib.Zip.ZipFile(jarPath)
             zip.BeginUpdate()
             zip.Add(auxpath, "aux.class")
 
             zip.CommitUpdate()
-            zip.Close()
 
         Catch ex As Exception
             MsgBox("Cannot add aux.class! Please make sure minecraft is closed the try installing again!!")
             If My.Computer.FileSystem.FileExists(auxpath) = True Then
                 My.Computer.FileSystem.DeleteFile(auxpath)
             End If
+        Finally
+            If zip IsNot Nothing Then zip.Close()
         End Try
     End Sub
 

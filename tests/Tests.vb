@@ -236,11 +236,33 @@ Module Tests
             InstallWithoutBackup(box)
             CheckInstalled(box)
         End Using
+        ' A version file that names no forge file: the mod installs without one.
+        Using box As New Sandbox()
+            File.WriteAllText(Path.Combine(box.Site, "mods/1.3.2/MorePlayerModels1.3.2.txt"), "v1 http://www.modfiles.example/installer/ 1.2")
+            InstallWithoutBackup(box)
+            Check(Entries(Path.Combine(box.Minecraft, "bin/minecraft.jar")).Contains("MorePlayerModels.class"), "mod not installed")
+        End Using
     End Sub
 
     Sub InstallModWithBackup()
-        Dim before = If(Directory.Exists(BackupFolder), Directory.GetFiles(BackupFolder), New String() {})
+        Dim before = If(Directory.Exists(BackupFolder), Directory.GetFileSystemEntries(BackupFolder), New String() {})
         Try
+            ' The backup zip cannot be written (a folder holds its name): the installer says so and stays.
+            For later = 0 To 2
+                Directory.CreateDirectory(Path.Combine(BackupFolder, Now.AddMinutes(later).ToString("dd-MM-yyyy@Hmm") & " (Before Installing More Player Models).zip"))
+            Next
+            Using box As New Sandbox()
+                Dim installer = box.Launch()
+                WaitReady(box)
+                Click("Install Mod")
+                Answer("Yes")
+                Answer("OK")
+                Answer("OK")
+                Check(Not installer.HasExited AndAlso Not Visible("installed"), "installer ended or installed")
+            End Using
+            For Each made In Directory.GetDirectories(BackupFolder).Except(before)
+                Directory.Delete(made)
+            Next
             Using box As New Sandbox()
                 box.Launch()
                 WaitReady(box)
@@ -258,8 +280,8 @@ Module Tests
                 Check(saved.Contains("saves/World1/level.dat") AndAlso saved.Contains("bin/minecraft.jar") AndAlso Not saved.Contains("MorePlayerModels.cfg"), "backup does not hold .minecraft as it was")
             End Using
         Finally
-            For Each made In Directory.GetFiles(BackupFolder).Except(before)
-                File.Delete(made)
+            For Each made In Directory.GetFileSystemEntries(BackupFolder).Except(before)
+                If Directory.Exists(made) Then Directory.Delete(made) Else File.Delete(made)
             Next
         End Try
     End Sub
@@ -306,12 +328,14 @@ Module Tests
             box.Launch()
             WaitReady(box)
             ClickAt(Tab("Restore"))
+            ClickAt(BackupBox)
+            Run("xdotool", "type --delay 20 """ & backup & "x""")
             ClickAt(RestoreButton)
             Answer("Yes")
             Answer("OK")
-            Check(File.Exists(Path.Combine(box.Minecraft, "mods/OldMod.txt")), "mods emptied with no backup chosen")
+            Check(File.Exists(Path.Combine(box.Minecraft, "mods/OldMod.txt")), "mods emptied with no backup found")
             ClickAt(BackupBox)
-            Run("xdotool", "type --delay 20 """ & backup & """")
+            Run("xdotool", "key End BackSpace")
             ClickAt(RestoreButton)
             Answer("Yes")
             Answer("OK")
