@@ -635,34 +635,30 @@ Public Class Form1
     End Sub
 
     Private Sub AuxFixDelete()
-        Dim zip As ICSharpCode.SharpZipLib.Zip.ZipFile = Nothing
         Try
-            zip = New ICSharpCode.SharpZipLib.Zip.ZipFile(jarPath)
-            zip.BeginUpdate()
-            zip.Delete("aux.class")
-            zip.CommitUpdate()
+            Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(jarPath)
+                zip.BeginUpdate()
+                zip.Delete("aux.class")
+                zip.CommitUpdate()
+            End Using
         Catch ex As Exception
-        Finally
-            If zip IsNot Nothing Then zip.Close()
         End Try
     End Sub
 
     Private Sub AuxFixAdd()
-        Dim zip As ICSharpCode.SharpZipLib.Zip.ZipFile = Nothing
         Try
-            zip = New ICSharpCode.SharpZipLib.Zip.ZipFile(jarPath)
-            zip.BeginUpdate()
-            zip.Add(auxpath, "aux.class")
+            Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(jarPath)
+                zip.BeginUpdate()
+                zip.Add(auxpath, "aux.class")
 
-            zip.CommitUpdate()
+                zip.CommitUpdate()
+            End Using
 
         Catch ex As Exception
             MsgBox("Cannot add aux.class! Please make sure minecraft is closed the try installing again!!")
             If My.Computer.FileSystem.FileExists(auxpath) = True Then
                 My.Computer.FileSystem.DeleteFile(auxpath)
             End If
-        Finally
-            If zip IsNot Nothing Then zip.Close()
         End Try
     End Sub
 
