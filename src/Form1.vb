@@ -488,13 +488,13 @@ Public Class Form1
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim druknfile As New OpenFileDialog
-        druknfile.InitialDirectory = minecraftBackup & "\"
-        druknfile.Filter = "Zip Files|*.zip"
-        druknfile.FilterIndex = 1
-        druknfile.RestoreDirectory = True
-        If druknfile.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            TextBox1.Text = druknfile.FileName
+        Dim backupFileDialog As New OpenFileDialog
+        backupFileDialog.InitialDirectory = minecraftBackup & "\"
+        backupFileDialog.Filter = "Zip Files|*.zip"
+        backupFileDialog.FilterIndex = 1
+        backupFileDialog.RestoreDirectory = True
+        If backupFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            TextBox1.Text = backupFileDialog.FileName
         End If
     End Sub
 
