@@ -29,7 +29,7 @@ Public Class Form1
     Dim configPath As String = appdata & "\.minecraft\config\"
     Dim minecraftBackup As String = Path.GetPathRoot(appdata) & "Minecraft_Backup"
     Dim threadwork As Boolean
-    Dim tempp As String()
+    Dim versionParts As String()
     Dim version_info As String
     Dim modVersion_Installed As String
     Dim modVersion_new As String
@@ -502,12 +502,12 @@ Public Class Form1
         Try
             If Not version_info = Nothing Then
                 Timer1.Enabled = False
-                tempp = version_info.Split(CType(Nothing, Char()), StringSplitOptions.RemoveEmptyEntries)
+                versionParts = version_info.Split(CType(Nothing, Char()), StringSplitOptions.RemoveEmptyEntries)
 
-                modVersion_new = tempp(2).Trim
+                modVersion_new = versionParts(2).Trim
 
-                If tempp.Count > 3 Then
-                    forgeversion = tempp(3).Trim
+                If versionParts.Count > 3 Then
+                    forgeversion = versionParts(3).Trim
                 End If
 
                 Label4.Text = modIs & " " & modVersion_new & mineccraftversion
@@ -532,12 +532,12 @@ Public Class Form1
                     End If
                 End If
 
-                If tempp(0) = "" Then Exit Sub
-                If tempp(0) = version Then Exit Sub
+                If versionParts(0) = "" Then Exit Sub
+                If versionParts(0) = version Then Exit Sub
                 Dim msg As MsgBoxResult = MsgBox("There is an updated installer for this mod!" & vbCrLf & "Would you like to visit installer page for download?", MsgBoxStyle.YesNo)
                 If msg = MsgBoxResult.Yes Then
                     Try
-                        Dim updatePage As String = tempp(1).Trim
+                        Dim updatePage As String = versionParts(1).Trim
                         If updatePage.StartsWith("http://", StringComparison.OrdinalIgnoreCase) OrElse updatePage.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then
                             Process.Start(updatePage)
                         End If
