@@ -40,7 +40,7 @@ Public Class Form1
     Dim modtemp As String = appdata & "\brivanor\mod_temp\MorePlayerModels1.3.2.zip"
     Dim version As String = "v1"
     Dim msgboxname As String = modIs & " Mod Installed"
-    Dim mineccraftversion As String = " for Minecraft 1.3.2"
+    Dim minecraftversion As String = " for Minecraft 1.3.2"
     Dim backupname As String = "Before Installing " & modIs
     Dim WithEvents _Downloader As WebFileDownloader
     Dim forgetouse As String = appdata & "\brivanor\mod_prerequisites\"
@@ -461,7 +461,7 @@ Public Class Form1
         Catch ex As Exception
             Me.Invoke(Sub()
                           Timer1.Enabled = False
-                          Label4.Text = modIs & " " & mineccraftversion
+                          Label4.Text = modIs & " " & minecraftversion
                       End Sub)
             If My.Computer.FileSystem.FileExists(modtemp) Then
                 Dim infoReader As System.IO.FileInfo
@@ -510,7 +510,7 @@ Public Class Form1
                     forgeversion = versionParts(3).Trim
                 End If
 
-                Label4.Text = modIs & " " & modVersion_new & mineccraftversion
+                Label4.Text = modIs & " " & modVersion_new & minecraftversion
 
                 If My.Computer.FileSystem.FileExists(modtemp) Then
                     If My.Computer.FileSystem.GetFileInfo(modtemp).Length <= 120 Then
