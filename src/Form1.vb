@@ -70,8 +70,8 @@ Public Class Form1
             ' Start the asynchronous operation.
             BackgroundWorker1.RunWorkerAsync()
         End If
-        Dim tempe = New System.Threading.Thread(AddressOf tempclear)
-        tempe.Start()
+        Dim tempclearThread = New System.Threading.Thread(AddressOf tempclear)
+        tempclearThread.Start()
 
     End Sub
 
@@ -375,8 +375,8 @@ Public Class Form1
                     If My.Computer.FileSystem.FileExists(forgetouse & forgeversion) Then My.Computer.FileSystem.DeleteFile(forgetouse & forgeversion)
                     If My.Computer.FileSystem.FileExists(modtemp & ".txt") Then My.Computer.FileSystem.DeleteFile(modtemp & ".txt")
                     SharpDownloadCheck()
-                    Dim tempe = New System.Threading.Thread(AddressOf tempclear)
-                    tempe.Start()
+                    Dim tempclearThread = New System.Threading.Thread(AddressOf tempclear)
+                    tempclearThread.Start()
 
                     MsgBox(ex.Message)
                 Catch exe As Exception
