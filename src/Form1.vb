@@ -179,14 +179,14 @@ Public Class Form1
                           End Sub)
                 If My.Computer.FileSystem.FileExists(auxpath) = False Then
                     If My.Computer.FileSystem.DirectoryExists(appdata & "\brivanor\mod_prerequisites\AuxFix\") = False Then
-                        My.Computer.FileSystem.CreateDirectory((appdata & "\brivanor\mod_prerequisites\AuxFix\"))
+                        My.Computer.FileSystem.CreateDirectory(appdata & "\brivanor\mod_prerequisites\AuxFix\")
                     End If
                     _Downloader = New WebFileDownloader
                     _Downloader.DownloadFileWithProgress("http://www.modfiles.example/requisites/vital/aux3.class", auxpath)
                 End If
                 If forgeversion <> Nothing Then
                     If My.Computer.FileSystem.DirectoryExists(forgetouse) = False Then
-                        My.Computer.FileSystem.CreateDirectory((forgetouse))
+                        My.Computer.FileSystem.CreateDirectory(forgetouse)
                     End If
                     If My.Computer.FileSystem.FileExists(forgetouse & forgeversion) = False Then
                         _Downloader = New WebFileDownloader
