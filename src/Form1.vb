@@ -145,13 +145,12 @@ Public Class Form1
                 Dim today As String = Format(Now(), "dd-MM-yyyy")
                 Dim hour As String = Format(Now(), "Hmm")
                 Dim backupdate As String = today + "@" + hour
-                Dim backuptitle As String = backupname
                 Me.Invoke(Sub() Label2.Text = "removing tga files")
                 If Dir(appdata & "\.minecraft\screenshots\*.tga") <> "" Then
                     'delete command 
                     Kill(appdata & "\.minecraft\screenshots\*.tga")
                 End If
-                Dim zippath As String = minecraftBackup & "\" & backupdate & " (" & backuptitle & ")" & ".zip"
+                Dim zippath As String = minecraftBackup & "\" & backupdate & " (" & backupname & ")" & ".zip"
                 Me.Invoke(Sub() Label2.Text = "compressing backup files")
                 Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip()
                 fz.CreateZip(zippath, minecraft1Path, True, "")
@@ -402,10 +401,6 @@ Public Class Form1
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
-            Dim appdatatrv As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-            Dim mcpath As String = appdatatrv & "\.minecraft"
-
-            Dim restorefile As String = ""
             Dim msg As MsgBoxResult = MsgBox("Are you sure you wish to restore to earlier backup?", MsgBoxStyle.YesNo)
             If msg = MsgBoxResult.Yes Then
 
@@ -421,9 +416,8 @@ Public Class Form1
 
                     Label3.Refresh()
                     Label3.Text = "Please Wait... Restoring"
-                    restorefile = TextBox1.Text
                     Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip()
-                    fz.ExtractZip(restorefile, minecraft1Path, "")
+                    fz.ExtractZip(TextBox1.Text, minecraft1Path, "")
                     Beep()
                     MsgBox("Your backup has been restored.")
                     TextBox1.Text = ""
